@@ -171,8 +171,8 @@ Public Class Notes
         sw.Write(sTmp2)
         sw.Close()
 
-        ' Opens the report in whatever program is associated with .rtf files.
-        System.Diagnostics.Process.Start(soutfile)
+        ' Opens the report in whatever program is associated with .rtf files, through xdg-open.
+        System.Diagnostics.Process.Start("xdg-open", """" & soutfile.Replace("\", "/") & """")
 
     End Sub
 

@@ -16,7 +16,7 @@ Public Module Program
         gDBConnection1.Open()
         gnCurrentPatientId = CInt(args(0))
         gnCurrentPatientName = args(1)
-        gApplicationExeDirectory = AppDomain.CurrentDomain.BaseDirectory
+        gApplicationExeDirectory = Path.GetDirectoryName(GetType(Program).Assembly.Location) & Path.DirectorySeparatorChar
         gApplicationDirectory = gApplicationExeDirectory
         Directory.CreateDirectory(gApplicationDirectory & "output")
         Return New Notes With {.ZScreenId = gNotesScreenId}

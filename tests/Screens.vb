@@ -26,26 +26,49 @@ Module Screens
             New SqlParameter("@text", text), New SqlParameter("@created", created))
     End Sub
 
-    ' Runs action on the first open form that match accepts, from inside the modal loop that shows it.
-    Sub WhenShown(match As Func(Of Form, Boolean), action As Action(Of Form))
+    ' Runs act on the first shown form that match accepts, from inside the modal loop that shows it.
+    Function WhenShown(match As Func(Of Form, Boolean), act As Action(Of Form)) As Timer
         Dim timer As New Timer With {.Interval = 50}
         AddHandler timer.Tick, Sub()
                                    Dim f = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Visible AndAlso match(x))
                                    If f Is Nothing Then Return
                                    timer.Stop()
-                                   action(f)
+                                   act(f)
                                End Sub
         timer.Start()
+        Return timer
+    End Function
+
+    ' Calls open, which shows a T with ShowDialog, and runs act on it there; act's failure is rethrown here.
+    Sub Drive(Of T As Form)(open As Action, act As Action(Of T))
+        Dim failure As New Exception(GetType(T).Name & " was not shown")
+        Dim timer = WhenShown(Function(f) TypeOf f Is T,
+                              Sub(f)
+                                  Try
+                                      failure = Nothing
+                                      act(CType(f, T))
+                                  Catch ex As Exception
+                                      failure = ex
+                                      f.Close()
+                                  End Try
+                              End Sub)
+        open()
+        timer.Stop()
+        If failure IsNot Nothing Then Throw failure
     End Sub
 
-    ' Answers the next message boxes in turn by their buttons' texts; said gets what each said.
-    Sub Answer(said As List(Of String), ParamArray buttons As String())
-        If buttons.Length = 0 Then Return
-        WhenShown(Function(f) f.GetType().Name = "MessageBoxForm",
-                  Sub(f)
-                      said.Add(String.Join("|", f.GetType().GetFields(BindingFlags.NonPublic Or BindingFlags.Instance).Where(Function(x) x.FieldType Is GetType(String)).Select(Function(x) x.GetValue(f))))
-                      Answer(said, buttons.Skip(1).ToArray())
-                      f.Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = buttons(0)).PerformClick()
-                  End Sub)
-    End Sub
+    ' Answers the message boxes that open shows, in turn, with the buttons named; gives what each said.
+    Function Answer(open As Action, ParamArray buttons As String()) As List(Of String)
+        Dim said As New List(Of String)
+        Dim timer As Timer = Nothing
+        timer = WhenShown(Function(f) f.GetType().Name = "MessageBoxForm",
+                          Sub(f)
+                              said.Add(String.Join("|", f.GetType().GetFields(BindingFlags.NonPublic Or BindingFlags.Instance).Where(Function(x) x.FieldType Is GetType(String)).Select(Function(x) x.GetValue(f))))
+                              f.Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = buttons(said.Count - 1)).PerformClick()
+                              If said.Count < buttons.Length Then timer.Start()
+                          End Sub)
+        open()
+        timer.Stop()
+        Return said
+    End Function
 End Module
