@@ -54,7 +54,10 @@ Namespace Global.melralin.solutions.swfrmStandardSave
             Dim table As DataTable = myDataset.Tables(sTableName)
             bNew = table.Rows.Count = 0
             If bNew Then table.Rows.Add(table.NewRow())
+            ' A binding works only once its control has a handle, which a control on a hidden tab
+            ' does not have until it shows.
             For Each c As Control In BoundControls(Me)
+                Dim handle As IntPtr = c.Handle
                 c.DataBindings.Add(If(TypeOf c Is swInkPicture, "InkData", "Text"), myDataset, sTableName & "." & CallByName(c, "ZColumnName", CallType.Get), True)
             Next
             AddHandler table.ColumnChanged, AddressOf ColumnChanged
