@@ -1,7 +1,7 @@
 Imports System.Drawing.Imaging
 Imports System.IO
 
-Namespace Global.Melralin.Solutions.Rtf
+Namespace Global.melralin.solutions.Rtf
 
     Public Module Helpers
 
