@@ -167,7 +167,9 @@ Public Class Notes
         ' The body is inserted last, so placeholder strings inside note text are not replaced.
         sTmp2 = sTmp2.Replace("[%ReportBody%]", strBodyText)
 
-        sw = New StreamWriter(soutfile, False, System.Text.Encoding.Default)
+        ' Windows-1252, the ANSI code page that RTF readers take, without the byte order mark that
+        ' Encoding.Default writes under Mono.
+        sw = New StreamWriter(soutfile, False, System.Text.Encoding.GetEncoding(1252))
         sw.Write(sTmp2)
         sw.Close()
 

@@ -84,6 +84,7 @@ Public Class NotesTests
         screen.lvNotes.Items(1).Selected = True
         screen.pbPrint.PerformClick()
         Dim report = File.ReadAllText(gApplicationDirectory & "output/NotesOut.rtf")
+        Assert.Equal(AscW("{"c), File.ReadAllBytes(gApplicationDirectory & "output/NotesOut.rtf")(0))
         Assert.Matches("Patient \d+\\b0\\par\s+\\fs20 Confidential.*" & Text.RegularExpressions.Regex.Escape(heading) & " \\par\\par second text", report.Replace(vbLf, " "))
         Assert.True(report.IndexOf("first text") < report.IndexOf("second text"))
         Assert.DoesNotContain("not selected", report)
