@@ -30,7 +30,7 @@ Module Screens
     Function WhenShown(match As Func(Of Form, Boolean), act As Action(Of Form)) As Timer
         Dim timer As New Timer With {.Interval = 50}
         AddHandler timer.Tick, Sub()
-                                   Dim f = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Visible AndAlso match(x))
+                                   Dim f = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(x) x.Visible AndAlso match(x))
                                    If f Is Nothing Then Return
                                    timer.Stop()
                                    act(f)
