@@ -26,7 +26,7 @@ Namespace Microsoft.Ink
             If Count = 0 Then Return ""
             Dim box = GetBoundingBox()
             box.Inflate(20, 20)
-            Dim file = Path.GetTempFileName() & ".png"
+            Dim file = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".png")
             Using picture As New Bitmap(box.Width, box.Height), g = Graphics.FromImage(picture)
                 g.Clear(Color.White)
                 g.TranslateTransform(-box.X, -box.Y)
