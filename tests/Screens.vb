@@ -11,7 +11,7 @@ Module Screens
     ' through the stand-in, and shows its Notes screen.
     Function OpenNotes(ParamArray notes As Object()()) As swnotes.Notes
         nextPatient += 1
-        swnotes.Program.Start({nextPatient.ToString(), ""}).Dispose()
+        If gDBConnection1 Is Nothing Then swnotes.Program.Start({nextPatient.ToString(), ""}).Dispose()
         For Each n In notes
             AddNote(nextPatient, n(0), n(1), n(2))
         Next
@@ -26,7 +26,7 @@ Module Screens
             New SqlParameter("@text", text), New SqlParameter("@created", created))
     End Sub
 
-    ' Runs act on the first shown form that match accepts, from inside the modal loop that shows it.
+    ' Runs act on the newest shown form that match accepts, from inside the modal loop that shows it.
     Function WhenShown(match As Func(Of Form, Boolean), act As Action(Of Form)) As Timer
         Dim timer As New Timer With {.Interval = 50}
         AddHandler timer.Tick, Sub()

@@ -47,7 +47,7 @@ Namespace Global.melralin.solutions.swfrmStandardSave
         End Function
 
         Protected Overrides Sub OnLoad(ByVal e As EventArgs)
-            Dim key As swTextBox = BoundControls(Me).OfType(Of swTextBox).First(Function(c) c.ZIsKey)
+            Dim key As swTextBox = KeyBox()
             Dim adapter As New SqlDataAdapter("select * from " & sTableName & " where " & key.ZColumnName & " = @key", gDBConnection1)
             adapter.SelectCommand.Parameters.AddWithValue("@key", CInt(Val(key.Text)))
             adapter.Fill(myDataset, sTableName)
@@ -81,7 +81,7 @@ Namespace Global.melralin.solutions.swfrmStandardSave
             If bNew AndAlso Not GetNewKey() Then Exit Sub
             manager.EndCurrentEdit()
             Dim row As DataRow = CType(manager.Current, DataRowView).Row
-            Dim key As String = BoundControls(Me).OfType(Of swTextBox).First(Function(c) c.ZIsKey).ZColumnName
+            Dim key As String = KeyBox().ZColumnName
             Dim cmd As New SqlCommand("", gDBConnection1)
             Dim columns As New List(Of String)
             For Each column As DataColumn In row.Table.Columns
@@ -107,6 +107,10 @@ Namespace Global.melralin.solutions.swfrmStandardSave
                 b.ReadValue()
             Next
         End Sub
+
+        Private Function KeyBox() As swTextBox
+            Return BoundControls(Me).OfType(Of swTextBox).First(Function(c) c.ZIsKey)
+        End Function
 
         Private Function Bindings() As IEnumerable(Of Binding)
             Return BoundControls(Me).SelectMany(Function(c) c.DataBindings.Cast(Of Binding)())
