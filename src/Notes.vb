@@ -206,11 +206,11 @@ Public Class Notes
 
                 nResultsId = CInt(sid)
 
-                ' The audit runs only after the delete returns. Any failure in either step shows
-                ' no message.
+                ' The audit runs only after the delete returns. A failure in either step is shown.
                 AuditInsert(ZScreenId, gnCurrentPatientId, 0, nResultsId, "Delete Note", "Delete Note: " & sNote, "notes", "")
 
             Catch ex As Exception
+                MessageBox.Show(ex.Message)
             End Try
 
             ' Reloads in every case, so the list shows what is still stored.

@@ -59,7 +59,7 @@ Public Class NotesEdit
     Public bCalledForPrinting As Boolean
 
     Public Overrides Function GetNewKey() As Boolean
-        ' SelectedValue.ToString throws if no type is selected.
+        ' SaveBegin has made sure that a type is selected.
         txtScreenPartId.Text = cmbType.SelectedValue.ToString
         Me.BindingContext(myDataset, Me.ZTableName).Current("notes_id") = swglobals.GetKey(Me.ZTableName, "notes_id")
         BindingContext(myDataset, sTableName).ResumeBinding()
@@ -68,7 +68,12 @@ Public Class NotesEdit
     End Function
 
     Public Overrides Function SaveBegin() As Boolean
-        ' Store the type picked by the user, which may differ from the one passed in.
+        ' Store the type picked by the user, which may differ from the one passed in. With no
+        ' type picked the note is not saved.
+        If cmbType.SelectedValue Is Nothing Then
+            MessageBox.Show("Please select a Type before saving the Note.")
+            Return False
+        End If
         Me.BindingContext(myDataset, Me.ZTableName).Current("screen_part_id") = cmbType.SelectedValue
         txtScreenPartId.Text = cmbType.SelectedValue.ToString
         Return True
@@ -125,8 +130,8 @@ Public Class NotesEdit
     End Function
 
     Private Sub SwButtonGeneric1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SwButtonGeneric1.Click
-        ' try with hand notes
-        Me.BindingContext(myDataset, Me.ZTableName).Current(Me.txtConverted.ZColumnName) = Me.ipHandNotes.Ink.Strokes.ToString
+        ' try with hand notes, which off a tablet PC the ink overlay collects
+        Me.BindingContext(myDataset, Me.ZTableName).Current(Me.txtConverted.ZColumnName) = If(gRunningOnTabletPC, Me.ipHandNotes.Ink, Me.ipHandNotes._inkOverlay.Ink).Strokes.ToString
 
         BindingContext(myDataset, sTableName).ResumeBinding()
     End Sub

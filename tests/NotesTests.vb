@@ -29,8 +29,9 @@ Public Class NotesTests
         Dim screen = OpenNotes()
         Drive(Of swnotes.NotesEdit)(AddressOf screen.pbNew.PerformClick,
             Sub(edit)
-                edit.cmbType.SelectedValue = 3
                 edit.txtConverted.Text = "first words"
+                Assert.Contains("Please select a Type before saving the Note.", Answer(AddressOf edit.swButtonSave.PerformClick, "OK").Single())
+                edit.cmbType.SelectedValue = 3
                 edit.swButtonSave.PerformClick()
                 Assert.Equal(1, screen.lvNotes.Items.Count)
                 edit.txtConverted.Text = "second words"

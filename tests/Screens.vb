@@ -49,7 +49,7 @@ Module Screens
                                       act(CType(f, T))
                                   Catch ex As Exception
                                       failure = ex
-                                      f.Close()
+                                      f.Dispose()
                                   End Try
                               End Sub)
         open()
