@@ -19,7 +19,7 @@ Public Class NoteEditTests
     End Function
 
     <Fact>
-    Sub J6_HandNotesAreSavedAndComeBackOnEditAndInPrint()
+    Sub HandNotesAreSavedAndComeBackOnEditAndInPrint()
         Dim screen = OpenNotes()
         Dim drawn = Letters("0,0 0,6 4,6", "2,0 2,6")
         Dim id = NewNote(screen, Sub(edit) edit.ipHandNotes._inkOverlay.Ink.Strokes.AddRange(drawn))
@@ -37,7 +37,7 @@ Public Class NoteEditTests
     End Sub
 
     <Fact>
-    Sub J7_ConvertPutsTheRecognisedTextIntoTheNote()
+    Sub ConvertPutsTheRecognisedTextIntoTheNote()
         Dim screen = OpenNotes()
         NewNote(screen, Sub(edit)
                             edit.ipHandNotes._inkOverlay.Ink.Strokes.AddRange(Letters("0,0 0,6 4,6", "8,0 8,6", "6,0 10,0", "6,6 10,6",
@@ -54,7 +54,7 @@ Public Class NoteEditTests
     End Sub
 
     <Fact>
-    Sub J8_ANoteForAPartOfAnotherScreenIsFoundAgainAndUpdatesItsCaller()
+    Sub ANoteForAPartOfAnotherScreenIsFoundAgainAndUpdatesItsCaller()
         OpenNotes().Close()
         Dim caller As New TextBox With {.Text = "Pressure high."}
         Dim first As New swnotes.NotesEdit(0, gnCurrentPatientId, 2, 7, 4, caller)

@@ -15,17 +15,18 @@ Public Class NotesTests
     End Function
 
     <Fact>
-    Sub J1_ListsThePatientsNotesOldestFirstWithTheNewestSelected()
+    Sub ListsThePatientsNotesOldestFirstWithTheNewestSelected()
         Dim screen = OpenNotes({#2026-02-01 09:00#, 2, "later"}, {#2026-01-01 09:00#, 1, "earlier"})
-        AddNote(gnCurrentPatientId + 1, #2026-03-01#, 1, "another patient")
-        Assert.Equal({"General", "Phone call"}, screen.lvNotes.Items.Cast(Of ListViewItem).Select(Function(li) li.SubItems(4).Text))
         Assert.Equal(1, screen.lvNotes.SelectedIndices(0))
+        AddNote(gnCurrentPatientId - 1, #2026-03-01#, 1, "another patient")
+        screen.Populate()
+        Assert.Equal({"General", "Phone call"}, screen.lvNotes.Items.Cast(Of ListViewItem).Select(Function(li) li.SubItems(4).Text))
         screen.swButtonClose.PerformClick()
         Assert.True(screen.IsDisposed)
     End Sub
 
     <Fact>
-    Sub J2_NewStoresTheNoteAndSavingAgainUpdatesIt()
+    Sub NewStoresTheNoteAndSavingAgainUpdatesIt()
         Dim screen = OpenNotes()
         Drive(Of swnotes.NotesEdit)(AddressOf screen.pbNew.PerformClick,
             Sub(edit)
@@ -43,7 +44,7 @@ Public Class NotesTests
     End Sub
 
     <Fact>
-    Sub J3_EditShowsTheNoteAndStoresItsChanges()
+    Sub EditShowsTheNoteAndStoresItsChanges()
         Dim screen = OpenNotes({#2026-01-01#, 1, "as written"})
         screen.lvNotes.SelectedItems.Clear()
         Assert.Contains("Please select a row before trying to Edit a Note.", Answer(AddressOf screen.pbEdit.PerformClick, "OK").Single())
@@ -62,7 +63,7 @@ Public Class NotesTests
     End Sub
 
     <Fact>
-    Sub J4_DeleteNeedsBothYesesAndIsAudited()
+    Sub DeleteNeedsBothYesesAndIsAudited()
         Dim screen = OpenNotes({#2026-01-01 08:30#, 1, "to go"})
         Dim menu = screen.lvNotes.ZMyContextMenu.MenuItems.Cast(Of MenuItem).Single(Function(m) m.Text = "Delete Note")
         Assert.Equal(1, Answer(AddressOf menu.PerformClick, "No").Count)
@@ -76,7 +77,7 @@ Public Class NotesTests
     End Sub
 
     <Fact>
-    Sub J5_PrintWritesTheSelectedNotesIntoTheTemplate()
+    Sub PrintWritesTheSelectedNotesIntoTheTemplate()
         Dim screen = OpenNotes({#2026-01-01#, 1, "first text"}, {#2026-01-02#, 2, "second text"}, {#2026-01-03#, 1, "not selected"})
         Dim heading = screen.lvNotes.Items(1).SubItems(2).Text
         screen.lvNotes.SelectedItems.Clear()
