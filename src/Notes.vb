@@ -68,7 +68,7 @@ Public Class Notes
     Private Sub pbNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbNew.Click
         Dim frmNewEditNote As NotesEdit
 
-        frmNewEditNote = New NotesEdit(0, CInt(gnCurrentPatientId.ToString), gNotesScreenId, 0, 0, Nothing)
+        frmNewEditNote = New NotesEdit(0, gnCurrentPatientId, gNotesScreenId, 0, 0, Nothing)
         AddHandler frmNewEditNote.Populate, AddressOf Me.Populate
         frmNewEditNote.ShowDialog()
 

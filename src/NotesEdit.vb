@@ -25,7 +25,7 @@ Public Class NotesEdit
         ' With no note id given, look up an existing note for this patient, screen, misc key and
         ' screen part so it is edited rather than duplicated. Only the first match is used; with
         ' none, the id stays "0".
-        If pnNotesId = 0 Or pnNotesId = 0 Then
+        If pnNotesId = 0 Then
             If pnScreenPartId > 0 Then
                 SQL = "select notes_id from notes where screen_id = " & pnScreenId.ToString & " and patient_id = " & pnPatientId.ToString & " and misc_key_id = " & pnMiscKeyId.ToString & " and screen_part_id = " & pnScreenPartId.ToString
                 dr = ExecuteReader(gDBConnection1, CommandType.Text, SQL)
