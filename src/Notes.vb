@@ -98,7 +98,6 @@ Public Class Notes
         Dim sfile As String = gApplicationExeDirectory & "Reports\" & "NotesTemplate.rtf"
         Dim sw As StreamWriter
         Dim soutfile As String = gApplicationDirectory & "output\" & "NotesOut" & ".rtf"
-        Dim sTmp As String
         Dim sTmp2 As String
 
         Dim i As Integer
@@ -106,8 +105,6 @@ Public Class Notes
         Dim frmNewNote As NotesEdit
 
         Dim strWork As String
-        Dim strPatient As String
-        Dim strBodyText As String
 
         If File.Exists(sfile) Then
             ' The template is read as ASCII because RTF markup is plain 7-bit text.
@@ -159,13 +156,11 @@ Public Class Notes
 
         End While
 
-        strPatient = gnCurrentPatientName
-        strBodyText = strWork
         'Replace parameters
-        sTmp2 = sTmp2.Replace("[%FPatientName%]", strPatient)
+        sTmp2 = sTmp2.Replace("[%FPatientName%]", gnCurrentPatientName)
         sTmp2 = sTmp2.Replace("[%Confidential%]", "Confidential")
         ' The body is inserted last, so placeholder strings inside note text are not replaced.
-        sTmp2 = sTmp2.Replace("[%ReportBody%]", strBodyText)
+        sTmp2 = sTmp2.Replace("[%ReportBody%]", strWork)
 
         ' Windows-1252, the ANSI code page that RTF readers take, without the byte order mark that
         ' Encoding.Default writes under Mono.
