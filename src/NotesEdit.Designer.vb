@@ -18,7 +18,7 @@ Partial Class NotesEdit
     Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
     Friend WithEvents txtConverted As melralin.solutions.swWindowControls.swTextBox
     Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
-    Friend WithEvents SwButtonGeneric1 As melralin.solutions.swWindowControls.swButtonGeneric
+    Friend WithEvents pbConvert As melralin.solutions.swWindowControls.swButtonGeneric
     Friend WithEvents ipHandNotes As melralin.solutions.inkcontrols.swInkPicture
     Friend WithEvents InkToolBar1 As Leszynski.Ink.InkToolBar
     Friend WithEvents txtScreenId As melralin.solutions.swWindowControls.swTextBox
@@ -39,7 +39,7 @@ Partial Class NotesEdit
         Me.Panel1 = New System.Windows.Forms.Panel
         Me.ipHandNotes = New melralin.solutions.inkcontrols.swInkPicture
         Me.InkToolBar1 = New Leszynski.Ink.InkToolBar
-        Me.SwButtonGeneric1 = New melralin.solutions.swWindowControls.swButtonGeneric
+        Me.pbConvert = New melralin.solutions.swWindowControls.swButtonGeneric
         Me.txtNotesId = New melralin.solutions.swWindowControls.swTextBox
         Me.txtScreenId = New melralin.solutions.swWindowControls.swTextBox
         Me.txtPatientId = New melralin.solutions.swWindowControls.swTextBox
@@ -64,10 +64,10 @@ Partial Class NotesEdit
         Me.pnlStandard.Controls.Add(Me.txtPatientId)
         Me.pnlStandard.Controls.Add(Me.txtScreenId)
         Me.pnlStandard.Controls.Add(Me.txtNotesId)
-        Me.pnlStandard.Controls.Add(Me.SwButtonGeneric1)
+        Me.pnlStandard.Controls.Add(Me.pbConvert)
         Me.pnlStandard.Name = "pnlStandard"
         Me.pnlStandard.Size = New System.Drawing.Size(80, 592)
-        Me.pnlStandard.Controls.SetChildIndex(Me.SwButtonGeneric1, 0)
+        Me.pnlStandard.Controls.SetChildIndex(Me.pbConvert, 0)
         Me.pnlStandard.Controls.SetChildIndex(Me.txtNotesId, 0)
         Me.pnlStandard.Controls.SetChildIndex(Me.swButtonClose, 0)
         Me.pnlStandard.Controls.SetChildIndex(Me.txtScreenId, 0)
@@ -165,13 +165,13 @@ Partial Class NotesEdit
         Me.InkToolBar1.Size = New System.Drawing.Size(544, 34)
         Me.InkToolBar1.TabIndex = 9
         '
-        'SwButtonGeneric1
+        'pbConvert
         '
-        Me.SwButtonGeneric1.FlatStyle = System.Windows.Forms.FlatStyle.System
-        Me.SwButtonGeneric1.Location = New System.Drawing.Point(8, 184)
-        Me.SwButtonGeneric1.Name = "SwButtonGeneric1"
-        Me.SwButtonGeneric1.TabIndex = 2
-        Me.SwButtonGeneric1.Text = "Convert"
+        Me.pbConvert.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.pbConvert.Location = New System.Drawing.Point(8, 184)
+        Me.pbConvert.Name = "pbConvert"
+        Me.pbConvert.TabIndex = 2
+        Me.pbConvert.Text = "Convert"
         '
         'txtNotesId
         '

@@ -129,7 +129,7 @@ Public Class NotesEdit
         RaiseEvent Populate() 'call event using event handler
     End Function
 
-    Private Sub SwButtonGeneric1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SwButtonGeneric1.Click
+    Private Sub pbConvert_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbConvert.Click
         ' try with hand notes, which off a tablet PC the ink overlay collects
         Me.BindingContext(myDataset, Me.ZTableName).Current(Me.txtConverted.ZColumnName) = If(gRunningOnTabletPC, Me.ipHandNotes.Ink, Me.ipHandNotes._inkOverlay.Ink).Strokes.ToString
 

@@ -42,7 +42,7 @@ Public Class NoteEditTests
         NewNote(screen, Sub(edit)
                             edit.ipHandNotes._inkOverlay.Ink.Strokes.AddRange(Letters("0,0 0,6 4,6", "8,0 8,6", "6,0 10,0", "6,6 10,6",
                                 "16,0 12,0 12,6", "12,3 15,3", "18,0 22,0", "20,0 20,6"))
-                            edit.SwButtonGeneric1.PerformClick()
+                            edit.pbConvert.PerformClick()
                             Assert.Equal("LIFT", edit.txtConverted.Text)
                         End Sub)
         screen.lvNotes.Items(0).Selected = True
